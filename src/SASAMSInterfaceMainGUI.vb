@@ -66,7 +66,7 @@ Public Class SASamsInterfaceMainGUI
         Catch ex As Exception
         End Try
         Me.luritsKey = "<RSAKeyValue><Modulus>tMftkYkPiwmTQFHJfxHH9Ta065YYzoh2lQvsP8vlCXr6lXA7LQ9tjiRsE9dwfU+OzrkBvQZs3GUGC3EoVDIVQ/zsLvfvD3CudRJwXdJcpuvs/1osaZ6n0KJ8ioqqucrZmClJVL9/SfEEFCNoHsr2PVaVksMjXBVLO8D5ds7Cwj0=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
-        Me.sasamsKey = "<RSAKeyValue><Modulus>YOUR_SASAMS_KEY_MODULUS</Modulus><Exponent>AQAB</Exponent><P>YOUR_P</P><Q>YOUR_Q</Q><DP>YOUR_DP</DP><DQ>YOUR_DQ</DQ><InverseQ>YOUR_INVERSEQ</InverseQ><D>YOUR_D</D></RSAKeyValue>"
+        Me.sasamsKey = "<RSAKeyValue><Modulus>oG27HbQh/YeyYVK40dA4t30w5xwojxj/KFZXchESbCcWiI0/3915c5IZhuthvwnt6BeNfkYUGEnNHtuUFORLI98mEWibkL2yKUgT0E6O/VElm7wgAyLm118LXWzESboWEd6LOIlFxqmgP43Bp5KvH1Vox3klFkNFfTesAziFdIM=</Modulus><Exponent>AQAB</Exponent><P>pmTDKaaxeXjZjExKBeoKc+sMMwdyfUa6Pp5S76wcHogKkZEM9vsfgWlh7r/HyQy/sD6nonowWbOiZoYvnmCwPQ==</P><Q>9tKhbAb6f3KDyR1w7emmeItPJVdJc/EXFa2aJJIjpu2iGaquB+RETLihwhIuYuk0hmbhqvMAVthxgAgMU2pDvw==</Q><DP>CEOi6dOspuLYsz4qwwZvxHgdH/+zsQMtRuToK505vE53b+lrYmzwkKXiRlBiJNssPh2uh8RX2GyymTL69HvK5Q==</DP><DQ>nQeumUrrTfAuNeKcOVDgj2qaBPi+i5wEAs+69K9hLU+cRNYY+H5akbEZgJ4OkvEpcKS9yAPn4Fi+BSWZqew+gw==</DQ><InverseQ>AwZpNT5XxMu2MFCiBeF7+RG0Xx/EPXnSi7XnG5sW+FSAvwIRqovfSdjcJ4VoMS2NwSM6t+I+dnWLjYLsfteqYQ==</InverseQ><D>GD08HlrPH+1WyFmlTx4005R4xRJ+FlDijIevIq7tp6WoQ+2DjyF5bjrO3JHH7QNlDMIyQLf55UmRUm4+y4FK0NxBYZ9lDkGk/7+kbyGMVxiHWiU4WLdrCHCrSCA38F0jtuavxfoZSip7wjO5i4ZHx/oX6dbVLDylAwKcizVmjHE=</D></RSAKeyValue>"
         ' The keys must be registered before encryptXML refers to "sasams" below.
         xmlp.updateKeys(Me.luritsKey, Me.sasamsKey)
         rootNode = xmlp.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
@@ -317,7 +317,7 @@ Public Class SASamsInterfaceMainGUI
         ' The first digit of the EMIS number picks the province folder. For example, "700123456"
         ' gives "Gauteng", and any other first character gives "National". In POP mode
         ' directoryIndex is set again from the source folder name.
-        Select Case Me.emisNumber.Substring(0, 1)
+        Select Case Strings.Left(Me.emisNumber, 1)
             Case "1"
                 Me.directoryIndex = "WesternCape"
             Case "2"
@@ -396,6 +396,8 @@ Public Class SASamsInterfaceMainGUI
             Else
                 Me.fileConfiguration = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolConfigurations"
                 Me.fileFailedConfiguration = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceProvinceFailedConfigurations"
+                Me.databaseDirectory = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolDatabases\SASAMSInterfaceSchoolDatabasesImported"
+                Me.databaseFailedDirectory = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolDatabases\SASAMSInterfaceSchoolDatabasesFailed"
                 Me.databaseBackupDirectory = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolDatabases\SASAMSInterfaceSchoolDatabasesProcessed"
                 Me.fileSelection = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolFiles\" & Me.directoryIndex & "\" & Me.emisNumber
             End If
@@ -427,7 +429,7 @@ Public Class SASamsInterfaceMainGUI
             Me.fbdInterfaceFile.SelectedPath = ""
             Me.fbdInterfaceFile.Description = "Select the EMIS folder containing interface files"
             Me.fbdInterfaceFile.ShowDialog()
-            sourcePath = Me.fbdInterfaceFile.SelectedPath.Trim()
+            sourcePath = Me.fbdInterfaceFile.SelectedPath.Trim().Replace("/", "\")
             If sourcePath = "" Then
                 Return
             End If
@@ -465,6 +467,7 @@ Public Class SASamsInterfaceMainGUI
             ' sending, sent and updated. They are checked in that order, and only the first
             ' missing one is reported. The match uses exact-case EndsWith.
             For Each sourceFile In My.Computer.FileSystem.GetDirectories(Me.fbdInterfaceFile.SelectedPath.Trim)
+                sourceFile = sourceFile.Replace("/", "\")
                 If sourceFile.EndsWith("\errors") Then
                     errorsFolderFlag = True
                 End If

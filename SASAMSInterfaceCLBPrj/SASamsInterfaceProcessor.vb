@@ -79,7 +79,7 @@ Public Class SASamsInterfaceProcessor
         Dim message As String = ""
         Dim logEntry As String
         Dim learners As List(Of String()) = Nothing
-        Dim fileName As String = ""
+        Dim interfaceFile As String
         Dim xmlp As New SASamsInterfaceXMLProcessor
         For Each folder As String In interfaceFolders
             IO.Directory.CreateDirectory(filesPath & "\" & folder)
@@ -93,7 +93,7 @@ Public Class SASamsInterfaceProcessor
             message = "Cannot read the SASAMS database: " & ex.Message
         End Try
         If message = "" Then
-            fileName = "SASAMSInterface_" & Me.school(0).Trim & "_" & DateTime.Now.ToString("yyyyMMddHHmmss") & ".xml"
+            interfaceFile = filesPath & "\sending\SASAMSInterface_" & Me.school(0).Trim & "_" & DateTime.Now.ToString("yyyyMMddHHmmss") & ".xml"
             xmlp.createDocument()
             Dim rootNode = xmlp.addChildOfRoot("SASAMSInterface", "ProcessingEnvironment", processingEnvironment, Nothing)
             Me.addRecord(xmlp, rootNode, "School", schoolColumns, Me.school)
@@ -102,9 +102,9 @@ Public Class SASamsInterfaceProcessor
                     Me.addRecord(xmlp, rootNode, "Learner", learnerColumns, learner)
                 End If
             Next
-            xmlp.saveDocument(filesPath & "\sending\" & fileName)
+            xmlp.saveDocument(interfaceFile)
             Me.createPOPTransmissionRegister(filesPath)
-            logEntry = Me.school(0).Trim & " " & filesPath & "\sending\" & fileName
+            logEntry = Me.school(0).Trim & " " & interfaceFile
         Else
             logEntry = databasePath & " " & message
         End If

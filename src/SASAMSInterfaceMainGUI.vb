@@ -66,7 +66,8 @@ Public Class SASamsInterfaceMainGUI
         Catch ex As Exception
         End Try
         Me.luritsKey = "<RSAKeyValue><Modulus>tMftkYkPiwmTQFHJfxHH9Ta065YYzoh2lQvsP8vlCXr6lXA7LQ9tjiRsE9dwfU+OzrkBvQZs3GUGC3EoVDIVQ/zsLvfvD3CudRJwXdJcpuvs/1osaZ6n0KJ8ioqqucrZmClJVL9/SfEEFCNoHsr2PVaVksMjXBVLO8D5ds7Cwj0=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
-        Me.sasamsKey = "<RSAKeyValue><Modulus>oG27HbQh/YeyYVK40dA4t30w5xwojxj/KFZXchESbCcWiI0/3915c5IZhuthvwnt6BeNfkYUGEnNHtuUFORLI98mEWibkL2yKUgT0E6O/VElm7wgAyLm118LXWzESboWEd6LOIlFxqmgP43Bp5KvH1Vox3klFkNFfTesAziFdIM=</Modulus><Exponent>AQAB</Exponent><P>pmTDKaaxeXjZjExKBeoKc+sMMwdyfUa6Pp5S76wcHogKkZEM9vsfgWlh7r/HyQy/sD6nonowWbOiZoYvnmCwPQ==</P><Q>9tKhbAb6f3KDyR1w7emmeItPJVdJc/EXFa2aJJIjpu2iGaquB+RETLihwhIuYuk0hmbhqvMAVthxgAgMU2pDvw==</Q><DP>CEOi6dOspuLYsz4qwwZvxHgdH/+zsQMtRuToK505vE53b+lrYmzwkKXiRlBiJNssPh2uh8RX2GyymTL69HvK5Q==</DP><DQ>nQeumUrrTfAuNeKcOVDgj2qaBPi+i5wEAs+69K9hLU+cRNYY+H5akbEZgJ4OkvEpcKS9yAPn4Fi+BSWZqew+gw==</DQ><InverseQ>AwZpNT5XxMu2MFCiBeF7+RG0Xx/EPXnSi7XnG5sW+FSAvwIRqovfSdjcJ4VoMS2NwSM6t+I+dnWLjYLsfteqYQ==</InverseQ><D>GD08HlrPH+1WyFmlTx4005R4xRJ+FlDijIevIq7tp6WoQ+2DjyF5bjrO3JHH7QNlDMIyQLf55UmRUm4+y4FK0NxBYZ9lDkGk/7+kbyGMVxiHWiU4WLdrCHCrSCA38F0jtuavxfoZSip7wjO5i4ZHx/oX6dbVLDylAwKcizVmjHE=</D></RSAKeyValue>"
+        ' The sasams key pair is made on this machine and kept only in its key container.
+        Me.sasamsKey = New Security.Cryptography.RSACryptoServiceProvider(1024).ToXmlString(True)
         ' The keys must be registered before encryptXML refers to "sasams" below.
         xmlp.updateKeys(Me.luritsKey, Me.sasamsKey)
         rootNode = xmlp.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
@@ -693,9 +694,15 @@ Public Class SASamsInterfaceMainGUI
                 Me.lbProcessingStatus.Text = "Use 'Set password' to authorize batch job execution"
                 Me.Enabled = False
                 Me.SendToBack()
-                failureMessage = Me.saveConfigurationSettings()
-                Me.Enabled = True
-                Me.BringToFront()
+                Try
+                    failureMessage = Me.saveConfigurationSettings()
+                Catch ex As Exception
+                    Me.lbProcessingStatus.Text = ex.Message
+                    Return
+                Finally
+                    Me.Enabled = True
+                    Me.BringToFront()
+                End Try
                 If failureMessage = "" Then
                     Me.lbProcessingStatus.Text = "1) Interface configuration saved successfully" & vbCrLf
                     Me.lbProcessingStatus.Text &= "2) Batch processing schedule created successfully" & vbCrLf
@@ -703,7 +710,7 @@ Public Class SASamsInterfaceMainGUI
                 Else
                     Me.lbProcessingStatus.Text = "1) Interface configuration saved successfully" & vbCrLf
                     Me.lbProcessingStatus.Text &= "2) Batch processing schedule could not be created" & vbCrLf
-                    Me.lbProcessingStatus.Text &= "3) Try 'Control Panel/Scheduled Tasks' to create it)"
+                    Me.lbProcessingStatus.Text &= "3) Try 'Control Panel/Scheduled Tasks' to create it)" & vbCrLf & failureMessage
                 End If
                 Return
             End If

@@ -131,21 +131,32 @@ Public Class SASamsInterfaceMainGUITests
         Assert.Equal("Enter all fields before saving the configuration", form.lbProcessingStatus.Text)
         post(form, "127.0.0.1:8080", "transmission secret")
         Assert.Equal("Invalid format provided for host URL", form.lbProcessingStatus.Text)
+        ' A file where the configuration folder belongs makes the save fail: the form shows why.
+        Dim configurations As String = folder & "/SASAMSInterface/SASAMSInterfaceSchool/SASAMSInterfaceSchoolConfigurations"
+        IO.File.WriteAllText(configurations, "")
+        post(form, luritsUrl, "transmission secret")
+        Assert.DoesNotContain("saved successfully", form.lbProcessingStatus.Text)
+        Assert.True(form.Enabled)
+        IO.File.Delete(configurations)
         post(form, luritsUrl, "transmission secret")
         Assert.Contains("1) Interface configuration saved successfully", form.lbProcessingStatus.Text)
         Assert.Contains("2) Batch processing schedule created successfully", form.lbProcessingStatus.Text)
         Dim configuration As New XmlDocument
-        configuration.Load(folder & "/SASAMSInterface/SASAMSInterfaceSchool/SASAMSInterfaceSchoolConfigurations/SASAMSInterfaceConfiguration_Gauteng_700123456.xml")
+        configuration.Load(configurations & "/SASAMSInterfaceConfiguration_Gauteng_700123456.xml")
         Assert.DoesNotContain("secret", configuration.OuterXml)
         Assert.Equal(luritsUrl, configuration.SelectSingleNode("//TransmissionHostURL").InnerText)
         Dim sasamsKey As New CspParameters With {.KeyContainerName = "sasams", .Flags = CspProviderFlags.UseMachineKeyStore Or CspProviderFlags.UseExistingKey}
         ' Mono's CryptoConfig lacks the name that Windows maps to AES-256.
         CryptoConfig.AddAlgorithm(GetType(RijndaelManaged), EncryptedXml.XmlEncAES256Url)
         Dim decryption As New EncryptedXml(configuration)
-        decryption.AddKeyNameMapping("sasams", New RSACryptoServiceProvider(sasamsKey))
+        Dim sasams As New RSACryptoServiceProvider(sasamsKey)
+        decryption.AddKeyNameMapping("sasams", sasams)
         decryption.DecryptDocument()
         Assert.Equal("database secret", configuration.SelectSingleNode("//DatabasePassword").InnerText)
         Assert.Equal("transmission secret", configuration.SelectSingleNode("//TransmissionPassword").InnerText)
+        ' The key that decrypts the passwords is not shipped in the program.
+        Dim program As String = IO.File.ReadAllText(GetType(SASamsInterfaceMainGUI).Assembly.Location, Text.Encoding.ASCII).Replace(vbNullChar, "")
+        Assert.DoesNotContain(Convert.ToBase64String(sasams.ExportParameters(False).Modulus), program)
         Assert.Contains("EncryptedData", IO.File.ReadAllText("SASAMSInterfaceConfiguration.xml"))
         Assert.StartsWith("SASAMSInterfaceBatch" & ControlChars.Tab, IO.File.ReadAllText(folder & "/tasks.txt"))
     End Sub

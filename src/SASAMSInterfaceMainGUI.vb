@@ -262,12 +262,12 @@ Public Class SASamsInterfaceMainGUI
         Me.Show()
     End Sub
     Private Sub btCreateInterface_Click(sender As Object, e As EventArgs) Handles btCreateInterface.Click
-        Dim sourcePath, sourceFile As String
+        Dim sourcePath, sourceSubfolder As String
         Dim emisNumericValue As Integer = 0
         Dim errorsFolderFlag As Boolean = False
         Dim logsFolderFlag As Boolean = False
         Dim processedFolderFlag As Boolean = False
-        Dim receivingrFolderFlag As Boolean = False
+        Dim receivingFolderFlag As Boolean = False
         Dim sendingFolderFlag As Boolean = False
         Dim sentFolderFlag As Boolean = False
         Dim updatedFolderFlag As Boolean = False
@@ -467,30 +467,30 @@ Public Class SASamsInterfaceMainGUI
             ' The source EMIS folder must hold the subfolders errors, logs, processed, receiving,
             ' sending, sent and updated. They are checked in that order, and only the first
             ' missing one is reported. The match uses exact-case EndsWith.
-            For Each sourceFile In My.Computer.FileSystem.GetDirectories(Me.fbdInterfaceFile.SelectedPath.Trim)
-                sourceFile = sourceFile.Replace("/", "\")
-                If sourceFile.EndsWith("\errors") Then
+            For Each sourceSubfolder In My.Computer.FileSystem.GetDirectories(Me.fbdInterfaceFile.SelectedPath.Trim)
+                sourceSubfolder = sourceSubfolder.Replace("/", "\")
+                If sourceSubfolder.EndsWith("\errors") Then
                     errorsFolderFlag = True
                 End If
-                If sourceFile.EndsWith("\logs") Then
+                If sourceSubfolder.EndsWith("\logs") Then
                     logsFolderFlag = True
                 End If
-                If sourceFile.EndsWith("\processed") Then
+                If sourceSubfolder.EndsWith("\processed") Then
                     processedFolderFlag = True
                 End If
-                If sourceFile.EndsWith("\receiving") Then
-                    receivingrFolderFlag = True
+                If sourceSubfolder.EndsWith("\receiving") Then
+                    receivingFolderFlag = True
                 End If
-                If sourceFile.EndsWith("\sending") Then
+                If sourceSubfolder.EndsWith("\sending") Then
                     sendingFolderFlag = True
                 End If
-                If sourceFile.EndsWith("\sent") Then
+                If sourceSubfolder.EndsWith("\sent") Then
                     sentFolderFlag = True
                 End If
-                If sourceFile.EndsWith("\updated") Then
+                If sourceSubfolder.EndsWith("\updated") Then
                     updatedFolderFlag = True
                 End If
-            Next sourceFile
+            Next sourceSubfolder
             If Not errorsFolderFlag Then
                 Me.lbProcessingStatus.Text = "Missing the " & ChrW(34) & "errors" & ChrW(34) & " folder"
                 Return
@@ -503,7 +503,7 @@ Public Class SASamsInterfaceMainGUI
                 Me.lbProcessingStatus.Text = "Missing the " & ChrW(34) & "processed" & ChrW(34) & " folder"
                 Return
             End If
-            If Not receivingrFolderFlag Then
+            If Not receivingFolderFlag Then
                 Me.lbProcessingStatus.Text = "Missing the " & ChrW(34) & "receiving" & ChrW(34) & " folder"
                 Return
             End If
@@ -601,7 +601,7 @@ Public Class SASamsInterfaceMainGUI
     End Sub
     Private Sub btPostFile_Click(sender As Object, e As EventArgs) Handles btPostFile.Click
         Dim i As Integer, fileCounter As Integer, errorFilesCounter As Integer, updateFilesCounter As Integer = 0
-        Dim directoryName As String
+        Dim sentFilePath As String
         Dim xmlStatusMessage As String = ""
         Dim failureMessage As String = ""
 
@@ -830,9 +830,9 @@ Public Class SASamsInterfaceMainGUI
                     ' Each file in "sent" asks the server for a matching feedback file. For
                     ' example, "SASAMSInterface_x.xml" is requested as "LURITSFeedbackFile_x.xml"
                     ' and stored under "receiving".
-                    For Each directoryName In My.Computer.FileSystem.GetFiles(Me.fileSelection & "\sent")
+                    For Each sentFilePath In My.Computer.FileSystem.GetFiles(Me.fileSelection & "\sent")
                         Me.httpProcessor = New SASamsInterfaceHTTPProcessor(Me.tbHostAddress.Text.Trim, "DownloadFileSystemAction")
-                        If Me.httpProcessor.receiveFile(Me.tbUsername.Text.Trim, Me.tbPassword.Text.Trim, directoryName.Trim.Substring(directoryName.LastIndexOf("\") + 1).Replace("SASAMSInterface", "LURITSFeedbackFile"), Me.fileSelection & "\receiving", "sending", Me.emisNumber) Then
+                        If Me.httpProcessor.receiveFile(Me.tbUsername.Text.Trim, Me.tbPassword.Text.Trim, sentFilePath.Trim.Substring(sentFilePath.LastIndexOf("\") + 1).Replace("SASAMSInterface", "LURITSFeedbackFile"), Me.fileSelection & "\receiving", "sending", Me.emisNumber) Then
                             ' errorFilesCounter counts only the calls where receiveFile returned
                             ' True.
                             errorFilesCounter += 1

@@ -80,7 +80,7 @@ Public Class SASamsInterfaceProcessor
         Dim logEntry As String
         Dim learners As List(Of String()) = Nothing
         Dim interfaceFile As String
-        Dim xmlp As New SASamsInterfaceXMLProcessor
+        Dim xmlProcessor As New SASamsInterfaceXMLProcessor
         For Each folder As String In interfaceFolders
             IO.Directory.CreateDirectory(filesPath & "\" & folder)
         Next
@@ -94,15 +94,15 @@ Public Class SASamsInterfaceProcessor
         End Try
         If message = "" Then
             interfaceFile = filesPath & "\sending\SASAMSInterface_" & Me.school(0).Trim & "_" & DateTime.Now.ToString("yyyyMMddHHmmss") & ".xml"
-            xmlp.createDocument()
-            Dim rootNode = xmlp.addChildOfRoot("SASAMSInterface", "ProcessingEnvironment", processingEnvironment, Nothing)
-            Me.addRecord(xmlp, rootNode, "School", schoolColumns, Me.school)
+            xmlProcessor.createDocument()
+            Dim rootNode = xmlProcessor.addChildOfRoot("SASAMSInterface", "ProcessingEnvironment", processingEnvironment, Nothing)
+            Me.addRecord(xmlProcessor, rootNode, "School", schoolColumns, Me.school)
             For Each learner As String() In learners
                 If learner(1) = Me.school(0) Then
-                    Me.addRecord(xmlp, rootNode, "Learner", learnerColumns, learner)
+                    Me.addRecord(xmlProcessor, rootNode, "Learner", learnerColumns, learner)
                 End If
             Next
-            xmlp.saveDocument(interfaceFile)
+            xmlProcessor.saveDocument(interfaceFile)
             Me.createPOPTransmissionRegister(filesPath)
             logEntry = Me.school(0).Trim & " " & interfaceFile
         Else
@@ -112,10 +112,10 @@ Public Class SASamsInterfaceProcessor
         IO.File.AppendAllText(appDataPath & "\SASAMSInterface.log", DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") & " " & logEntry & Environment.NewLine)
         Return message
     End Function
-    Private Sub addRecord(xmlp As SASamsInterfaceXMLProcessor, parent As Xml.XmlElement, name As String, columns As String(), values As String())
-        Dim record As Xml.XmlElement = xmlp.addChildOfChild(parent, name, Nothing, Nothing, Nothing)
+    Private Sub addRecord(xmlProcessor As SASamsInterfaceXMLProcessor, parent As Xml.XmlElement, name As String, columns As String(), values As String())
+        Dim record As Xml.XmlElement = xmlProcessor.addChildOfChild(parent, name, Nothing, Nothing, Nothing)
         For i As Integer = 0 To columns.Length - 1
-            xmlp.addChildOfChild(record, columns(i), Nothing, Nothing, values(i))
+            xmlProcessor.addChildOfChild(record, columns(i), Nothing, Nothing, values(i))
         Next
     End Sub
     ''' <summary>

@@ -20,8 +20,8 @@ Public Class SASamsInterfaceMainGUI
     Dim interfaceProcessor As SASamsInterfaceProcessor
     Dim ftpProcessor As SASAMSInterfaceFTPProcessor
     Dim httpProcessor As SASamsInterfaceHTTPProcessor
-    Dim xmlp As SASamsInterfaceXMLProcessor
-    Dim taskp As SASAMSInterfaceTaskProcessor
+    Dim xmlProcessor As SASamsInterfaceXMLProcessor
+    Dim taskProcessor As SASAMSInterfaceTaskProcessor
     Dim aCursor As Cursor
     ''' <summary>
     ''' The summary is rebuilt in full each time. Passwords are always shown as a fixed row of
@@ -52,36 +52,36 @@ Public Class SASamsInterfaceMainGUI
     ''' message to show.
     ''' </summary>
     Private Function saveConfigurationSettings() As String
-        Dim xmlStatusMessage As String
-        Me.xmlp = New SASamsInterfaceXMLProcessor
-        xmlp.createDocument()
+        Dim taskStatusMessage As String
+        Me.xmlProcessor = New SASamsInterfaceXMLProcessor
+        xmlProcessor.createDocument()
         ' deleteKey may throw when the key is absent, and that is ignored so the keys can be added
         ' fresh.
         Try
-            xmlp.deleteKey("lurits")
+            xmlProcessor.deleteKey("lurits")
         Catch ex As Exception
         End Try
         Try
-            xmlp.deleteKey("sasams")
+            xmlProcessor.deleteKey("sasams")
         Catch ex As Exception
         End Try
         Me.luritsKey = "<RSAKeyValue><Modulus>tMftkYkPiwmTQFHJfxHH9Ta065YYzoh2lQvsP8vlCXr6lXA7LQ9tjiRsE9dwfU+OzrkBvQZs3GUGC3EoVDIVQ/zsLvfvD3CudRJwXdJcpuvs/1osaZ6n0KJ8ioqqucrZmClJVL9/SfEEFCNoHsr2PVaVksMjXBVLO8D5ds7Cwj0=</Modulus><Exponent>AQAB</Exponent></RSAKeyValue>"
         ' The sasams key pair is made on this machine and kept only in its key container.
         Me.sasamsKey = New Security.Cryptography.RSACryptoServiceProvider(1024).ToXmlString(True)
         ' The keys must be registered before encryptXML refers to "sasams" below.
-        xmlp.updateKeys(Me.luritsKey, Me.sasamsKey)
-        rootNode = xmlp.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "ProcessingEnvironment", Nothing, Nothing, Me.processingEnvironment)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "DatabasePath", Nothing, Nothing, Me.databaseSelection)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "DatabaseUsername", Nothing, Nothing, Me.databaseUsername)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "DatabasePassword", Nothing, Nothing, Me.databasePassword)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "InterfaceFilesPath", Nothing, Nothing, Me.fileSelection)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "TransmissionMedium", Nothing, Nothing, Me.fileTransmissionMedium)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "TransmissionHostURL", Nothing, Nothing, Me.fileTransmissionHost)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "TransmissionPort", Nothing, Nothing, Me.fileTransmissionPort)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "TransmissionFTPDirectory", Nothing, Nothing, Me.fileTransmissionRoot)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "TransmissionUsername", Nothing, Nothing, Me.fileTransmissionUsername)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "TransmissionPassword", Nothing, Nothing, Me.fileTransmissionPassword)
+        xmlProcessor.updateKeys(Me.luritsKey, Me.sasamsKey)
+        rootNode = xmlProcessor.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "ProcessingEnvironment", Nothing, Nothing, Me.processingEnvironment)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "DatabasePath", Nothing, Nothing, Me.databaseSelection)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "DatabaseUsername", Nothing, Nothing, Me.databaseUsername)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "DatabasePassword", Nothing, Nothing, Me.databasePassword)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "InterfaceFilesPath", Nothing, Nothing, Me.fileSelection)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionMedium", Nothing, Nothing, Me.fileTransmissionMedium)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionHostURL", Nothing, Nothing, Me.fileTransmissionHost)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionPort", Nothing, Nothing, Me.fileTransmissionPort)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionFTPDirectory", Nothing, Nothing, Me.fileTransmissionRoot)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionUsername", Nothing, Nothing, Me.fileTransmissionUsername)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionPassword", Nothing, Nothing, Me.fileTransmissionPassword)
         If Not My.Computer.FileSystem.DirectoryExists(Me.fileConfiguration) Then
             My.Computer.FileSystem.CreateDirectory(Me.fileConfiguration)
         End If
@@ -89,35 +89,35 @@ Public Class SASamsInterfaceMainGUI
             My.Computer.FileSystem.CreateDirectory(Me.fileFailedConfiguration)
         End If
         ' Encryption runs after every node has been added and before the document is saved.
-        xmlp.encryptXML("DatabasePassword", "sasams")
-        xmlp.encryptXML("TransmissionPassword", "sasams")
+        xmlProcessor.encryptXML("DatabasePassword", "sasams")
+        xmlProcessor.encryptXML("TransmissionPassword", "sasams")
         ' Any earlier file for the same province and EMIS is deleted first, so the save always
         ' starts from nothing.
         If My.Computer.FileSystem.FileExists(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.directoryIndex & "_" & Me.emisNumber & ".xml") Then
             My.Computer.FileSystem.DeleteFile(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.directoryIndex & "_" & Me.emisNumber & ".xml")
         End If
-        xmlp.saveDocument(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.directoryIndex & "_" & Me.emisNumber & ".xml")
+        xmlProcessor.saveDocument(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.directoryIndex & "_" & Me.emisNumber & ".xml")
         ' This new document holds only the configuration path. It overwrites the fixed-name file
         ' in the working directory, so only the most recent configuration is pointed to.
-        xmlp = New SASamsInterfaceXMLProcessor
-        xmlp.createDocument()
-        rootNode = xmlp.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
-        topLayoutNode0 = xmlp.addChildOfChild(rootNode, "ConfigurationPath", Nothing, Nothing, Me.fileConfiguration)
-        xmlp.encryptXML("ConfigurationPath", "sasams")
+        xmlProcessor = New SASamsInterfaceXMLProcessor
+        xmlProcessor.createDocument()
+        rootNode = xmlProcessor.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
+        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "ConfigurationPath", Nothing, Nothing, Me.fileConfiguration)
+        xmlProcessor.encryptXML("ConfigurationPath", "sasams")
         If My.Computer.FileSystem.FileExists(Me.configurationFileNameSystem) Then
             My.Computer.FileSystem.DeleteFile(Me.configurationFileNameSystem)
         End If
-        xmlp.saveDocument(Me.configurationFileNameSystem)
+        xmlProcessor.saveDocument(Me.configurationFileNameSystem)
         Try
-            Me.taskp = New SASAMSInterfaceTaskProcessor
+            Me.taskProcessor = New SASAMSInterfaceTaskProcessor
             ' A non-empty result from updateTask leads to scheduleTask and one more update. Only a
             ' second non-empty result is returned, and any exception is returned as its message.
-            xmlStatusMessage = taskp.updateTask()
-            If xmlStatusMessage <> "" Then
-                taskp.scheduleTask()
-                xmlStatusMessage = taskp.updateTask()
-                If xmlStatusMessage <> "" Then
-                    Return xmlStatusMessage
+            taskStatusMessage = taskProcessor.updateTask()
+            If taskStatusMessage <> "" Then
+                taskProcessor.scheduleTask()
+                taskStatusMessage = taskProcessor.updateTask()
+                If taskStatusMessage <> "" Then
+                    Return taskStatusMessage
                 Else
                     Return ""
                 End If
@@ -602,7 +602,6 @@ Public Class SASamsInterfaceMainGUI
     Private Sub btPostFile_Click(sender As Object, e As EventArgs) Handles btPostFile.Click
         Dim i As Integer, fileCounter As Integer, errorFilesCounter As Integer, updateFilesCounter As Integer = 0
         Dim sentFilePath As String
-        Dim xmlStatusMessage As String = ""
         Dim failureMessage As String = ""
 
         Me.lbProcessingEnvironment.Visible = False

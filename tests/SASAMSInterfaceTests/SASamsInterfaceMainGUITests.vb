@@ -164,10 +164,10 @@ Public Class SASamsInterfaceMainGUITests
     <Fact>
     Public Sub TaskProcessorSchedulesMissingTask()
         Environment.SetEnvironmentVariable("SCHTASKS_STORE", newFolder() & "/tasks.txt")
-        Dim taskp As New SASAMSInterfaceTaskProcessor
-        Assert.Equal("ERROR: The system cannot find the file specified.", taskp.updateTask())
-        Assert.Equal("", taskp.scheduleTask())
-        Assert.Equal("", taskp.updateTask())
+        Dim taskProcessor As New SASAMSInterfaceTaskProcessor
+        Assert.Equal("ERROR: The system cannot find the file specified.", taskProcessor.updateTask())
+        Assert.Equal("", taskProcessor.scheduleTask())
+        Assert.Equal("", taskProcessor.updateTask())
     End Sub
 
     <Fact>

@@ -2,10 +2,10 @@ Imports SASAMSInterfaceCLBPrj
 
 Public Class SASamsInterfaceMainGUI
     ''' <summary>
-    ''' These are declared without a type, so they are Object and hold whatever the XML processor
+    ''' This is declared without a type, so it is Object and holds whatever the XML processor
     ''' returns.
     ''' </summary>
-    Dim rootNode, topHeaderNode, topLayoutNode0, topLayoutNode1, nextLayoutNode1
+    Dim rootNode
     Dim systemBaseDirectory As String
     Dim configurationFileNameSystem As String
     Dim databaseSelection, databaseUsername, databasePassword As String
@@ -71,17 +71,17 @@ Public Class SASamsInterfaceMainGUI
         ' The keys must be registered before encryptXML refers to "sasams" below.
         xmlProcessor.updateKeys(Me.luritsKey, Me.sasamsKey)
         rootNode = xmlProcessor.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "ProcessingEnvironment", Nothing, Nothing, Me.processingEnvironment)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "DatabasePath", Nothing, Nothing, Me.databaseSelection)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "DatabaseUsername", Nothing, Nothing, Me.databaseUsername)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "DatabasePassword", Nothing, Nothing, Me.databasePassword)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "InterfaceFilesPath", Nothing, Nothing, Me.fileSelection)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionMedium", Nothing, Nothing, Me.fileTransmissionMedium)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionHostURL", Nothing, Nothing, Me.fileTransmissionHost)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionPort", Nothing, Nothing, Me.fileTransmissionPort)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionFTPDirectory", Nothing, Nothing, Me.fileTransmissionRoot)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionUsername", Nothing, Nothing, Me.fileTransmissionUsername)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "TransmissionPassword", Nothing, Nothing, Me.fileTransmissionPassword)
+        xmlProcessor.addChildOfChild(rootNode, "ProcessingEnvironment", Nothing, Nothing, Me.processingEnvironment)
+        xmlProcessor.addChildOfChild(rootNode, "DatabasePath", Nothing, Nothing, Me.databaseSelection)
+        xmlProcessor.addChildOfChild(rootNode, "DatabaseUsername", Nothing, Nothing, Me.databaseUsername)
+        xmlProcessor.addChildOfChild(rootNode, "DatabasePassword", Nothing, Nothing, Me.databasePassword)
+        xmlProcessor.addChildOfChild(rootNode, "InterfaceFilesPath", Nothing, Nothing, Me.fileSelection)
+        xmlProcessor.addChildOfChild(rootNode, "TransmissionMedium", Nothing, Nothing, Me.fileTransmissionMedium)
+        xmlProcessor.addChildOfChild(rootNode, "TransmissionHostURL", Nothing, Nothing, Me.fileTransmissionHost)
+        xmlProcessor.addChildOfChild(rootNode, "TransmissionPort", Nothing, Nothing, Me.fileTransmissionPort)
+        xmlProcessor.addChildOfChild(rootNode, "TransmissionFTPDirectory", Nothing, Nothing, Me.fileTransmissionRoot)
+        xmlProcessor.addChildOfChild(rootNode, "TransmissionUsername", Nothing, Nothing, Me.fileTransmissionUsername)
+        xmlProcessor.addChildOfChild(rootNode, "TransmissionPassword", Nothing, Nothing, Me.fileTransmissionPassword)
         If Not My.Computer.FileSystem.DirectoryExists(Me.fileConfiguration) Then
             My.Computer.FileSystem.CreateDirectory(Me.fileConfiguration)
         End If
@@ -102,7 +102,7 @@ Public Class SASamsInterfaceMainGUI
         xmlProcessor = New SASamsInterfaceXMLProcessor
         xmlProcessor.createDocument()
         rootNode = xmlProcessor.addChildOfRoot("SASAMSInterfaceConfiguration", Nothing, Nothing, Nothing)
-        topLayoutNode0 = xmlProcessor.addChildOfChild(rootNode, "ConfigurationPath", Nothing, Nothing, Me.fileConfiguration)
+        xmlProcessor.addChildOfChild(rootNode, "ConfigurationPath", Nothing, Nothing, Me.fileConfiguration)
         xmlProcessor.encryptXML("ConfigurationPath", "sasams")
         If My.Computer.FileSystem.FileExists(Me.configurationFileNameSystem) Then
             My.Computer.FileSystem.DeleteFile(Me.configurationFileNameSystem)

@@ -14,7 +14,7 @@ Public Class SASamsInterfaceMainGUI
     Dim fileSelection, fileConfiguration As String, fileFailedConfiguration As String
     Dim fileTransmissionMedium, fileTransmissionHost, fileTransmissionPort, fileTransmissionRoot, fileTransmissionUsername, fileTransmissionPassword As String
     Dim luritsKey, sasamsKey As String
-    Dim schoolStatusId As String, processingEnvironment As String, directoryIndex As String
+    Dim schoolStatusId As String, processingEnvironment As String, provinceFolder As String
     Dim emisNumber As String, districtName As String
     Dim saveConfiguration As Boolean
     Dim interfaceProcessor As SASamsInterfaceProcessor
@@ -93,10 +93,10 @@ Public Class SASamsInterfaceMainGUI
         xmlProcessor.encryptXML("TransmissionPassword", "sasams")
         ' Any earlier file for the same province and EMIS is deleted first, so the save always
         ' starts from nothing.
-        If My.Computer.FileSystem.FileExists(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.directoryIndex & "_" & Me.emisNumber & ".xml") Then
-            My.Computer.FileSystem.DeleteFile(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.directoryIndex & "_" & Me.emisNumber & ".xml")
+        If My.Computer.FileSystem.FileExists(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.provinceFolder & "_" & Me.emisNumber & ".xml") Then
+            My.Computer.FileSystem.DeleteFile(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.provinceFolder & "_" & Me.emisNumber & ".xml")
         End If
-        xmlProcessor.saveDocument(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.directoryIndex & "_" & Me.emisNumber & ".xml")
+        xmlProcessor.saveDocument(Me.fileConfiguration & "\SASAMSInterfaceConfiguration_" & Me.provinceFolder & "_" & Me.emisNumber & ".xml")
         ' This new document holds only the configuration path. It overwrites the fixed-name file
         ' in the working directory, so only the most recent configuration is pointed to.
         xmlProcessor = New SASamsInterfaceXMLProcessor
@@ -317,28 +317,28 @@ Public Class SASamsInterfaceMainGUI
         End If
         ' The first digit of the EMIS number picks the province folder. For example, "700123456"
         ' gives "Gauteng", and any other first character gives "National". In POP mode
-        ' directoryIndex is set again from the source folder name.
+        ' provinceFolder is set again from the source folder name.
         Select Case Strings.Left(Me.emisNumber, 1)
             Case "1"
-                Me.directoryIndex = "WesternCape"
+                Me.provinceFolder = "WesternCape"
             Case "2"
-                Me.directoryIndex = "EasternCape"
+                Me.provinceFolder = "EasternCape"
             Case "3"
-                Me.directoryIndex = "NorthernCape"
+                Me.provinceFolder = "NorthernCape"
             Case "4"
-                Me.directoryIndex = "FreeState"
+                Me.provinceFolder = "FreeState"
             Case "5"
-                Me.directoryIndex = "KwazuluNatal"
+                Me.provinceFolder = "KwazuluNatal"
             Case "6"
-                Me.directoryIndex = "NorthWest"
+                Me.provinceFolder = "NorthWest"
             Case "7"
-                Me.directoryIndex = "Gauteng"
+                Me.provinceFolder = "Gauteng"
             Case "8"
-                Me.directoryIndex = "Mpumalanga"
+                Me.provinceFolder = "Mpumalanga"
             Case "9"
-                Me.directoryIndex = "Limpopo"
+                Me.provinceFolder = "Limpopo"
             Case Else
-                Me.directoryIndex = "National"
+                Me.provinceFolder = "National"
 
         End Select
         Me.fbdInterfaceFile.SelectedPath = ""
@@ -393,14 +393,14 @@ Public Class SASamsInterfaceMainGUI
                 Me.databaseFailedDirectory = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceProvince\SASAMSInterfaceProvinceDatabases\SASAMSInterfaceProvinceDatabasesFailed"
                 ' The interface files go to
                 ' <selection>\SASAMSInterface\SASAMSInterfaceProvince\SASAMSInterfaceProvinceFiles\<province>\<EMIS>.
-                Me.fileSelection = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceProvince\SASAMSInterfaceProvinceFiles\" & Me.directoryIndex & "\" & Me.emisNumber
+                Me.fileSelection = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceProvince\SASAMSInterfaceProvinceFiles\" & Me.provinceFolder & "\" & Me.emisNumber
             Else
                 Me.fileConfiguration = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolConfigurations"
                 Me.fileFailedConfiguration = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceProvinceFailedConfigurations"
                 Me.databaseDirectory = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolDatabases\SASAMSInterfaceSchoolDatabasesImported"
                 Me.databaseFailedDirectory = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolDatabases\SASAMSInterfaceSchoolDatabasesFailed"
                 Me.databaseBackupDirectory = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolDatabases\SASAMSInterfaceSchoolDatabasesProcessed"
-                Me.fileSelection = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolFiles\" & Me.directoryIndex & "\" & Me.emisNumber
+                Me.fileSelection = Me.fileSelection & "\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolFiles\" & Me.provinceFolder & "\" & Me.emisNumber
             End If
             ' databaseSelection is re-pointed at the copy made below, so interface generation
             ' reads the copy and not the chosen file.
@@ -458,7 +458,7 @@ Public Class SASamsInterfaceMainGUI
             ' Two segments are stripped, and the rest must still be the SchoolFiles folder. This
             ' makes sure the source sits exactly at <province>\<EMIS> under it.
             sourcePath = sourcePath.Remove(sourcePath.LastIndexOf("\"))
-            Me.directoryIndex = sourcePath.Substring(sourcePath.LastIndexOf("\") + 1)
+            Me.provinceFolder = sourcePath.Substring(sourcePath.LastIndexOf("\") + 1)
             sourcePath = sourcePath.Remove(sourcePath.LastIndexOf("\"))
             If Not sourcePath.Contains("\SASAMSInterface\SASAMSInterfaceSchool\SASAMSInterfaceSchoolFiles") Then
                 Me.lbProcessingStatus.Text = "The selected source folder may not be used"
@@ -519,7 +519,7 @@ Public Class SASamsInterfaceMainGUI
                 Me.lbProcessingStatus.Text = "Missing the " & ChrW(34) & "updated" & ChrW(34) & " folder"
                 Return
             End If
-            Me.fileSelection = Me.fileSelection & "\" & Me.directoryIndex & "\" & Me.emisNumber
+            Me.fileSelection = Me.fileSelection & "\" & Me.provinceFolder & "\" & Me.emisNumber
             ' The school folder is copied into the POP tree under <province>\<EMIS>, overwriting
             ' existing files.
             My.Computer.FileSystem.CopyDirectory(Me.fbdInterfaceFile.SelectedPath.Trim, Me.fileSelection, True)

@@ -22,7 +22,7 @@ Public Class SASamsInterfaceMainGUI
     Dim httpProcessor As SASamsInterfaceHTTPProcessor
     Dim xmlProcessor As SASamsInterfaceXMLProcessor
     Dim taskProcessor As SASAMSInterfaceTaskProcessor
-    Dim aCursor As Cursor
+    Dim savedCursor As Cursor
     ''' <summary>
     ''' The summary is rebuilt in full each time. Passwords are always shown as a fixed row of
     ''' asterisks, whatever their length.
@@ -534,7 +534,7 @@ Public Class SASamsInterfaceMainGUI
                 Me.btPostFile.Enabled = True
                 Me.btExit.Enabled = True
             Else
-                Cursor.Current = Me.aCursor
+                Cursor.Current = Me.savedCursor
                 Me.Enabled = True
                 Me.lbUsername.Visible = False
                 Me.tbUsername.Visible = False
@@ -559,13 +559,13 @@ Public Class SASamsInterfaceMainGUI
             Me.btPostFile.Enabled = False
             Me.btExit.Enabled = False
             Me.lbProcessingStatus.Text = "Please wait - SASAMS interface generation in progress"
-            Me.aCursor = Cursor.Current
+            Me.savedCursor = Cursor.Current
             Cursor.Current = Cursors.WaitCursor
             Me.Enabled = False
             Me.interfaceProcessor = New SASamsInterfaceProcessor
             ' An empty result means success. Any other text is an error message shown to the user.
             invalidDatabaseMessage = Me.interfaceProcessor.createInterfaceFiles(Me.getAppDataPath, Me.databaseSelection, Me.databaseUsername, Me.databasePassword, Me.fileSelection, Me.processingEnvironment)
-            Cursor.Current = Me.aCursor
+            Cursor.Current = Me.savedCursor
             Me.Enabled = True
             If invalidDatabaseMessage = "" Then
                 ' The EMIS number and status id from the processor decide later which upload and
@@ -585,7 +585,7 @@ Public Class SASamsInterfaceMainGUI
                 Me.btExit.Enabled = True
             End If
         Else
-            Cursor.Current = Me.aCursor
+            Cursor.Current = Me.savedCursor
             Me.Enabled = True
             Me.lbUsername.Visible = False
             Me.tbUsername.Visible = False
@@ -718,7 +718,7 @@ Public Class SASamsInterfaceMainGUI
             Me.btPostFile.Enabled = False
             Me.btExit.Enabled = False
             Me.lbProcessingStatus.Text = "Please wait while the SASAMS entries are being posted to LURITS"
-            Me.aCursor = Cursor.Current
+            Me.savedCursor = Cursor.Current
             Cursor.Current = Cursors.WaitCursor
             Me.Enabled = False
             ' In POP mode the register is built from the files copied into the POP tree. In the
@@ -731,14 +731,14 @@ Public Class SASamsInterfaceMainGUI
                 Me.lbProcessingStatus.Text = "Internal Error: Missing interface processor object"
                 Me.btPostFile.Enabled = True
                 Me.btExit.Enabled = True
-                Cursor.Current = Me.aCursor
+                Cursor.Current = Me.savedCursor
                 Me.Enabled = True
                 Return
             ElseIf Me.interfaceProcessor.getFileNames.Length <= 0 Or Me.interfaceProcessor.getFilePaths.Length <= 0 Then
                 Me.lbProcessingStatus.Text = "No interface files need be posted at this time"
                 Me.btPostFile.Enabled = True
                 Me.btExit.Enabled = True
-                Cursor.Current = Me.aCursor
+                Cursor.Current = Me.savedCursor
                 Me.Enabled = True
                 Return
             ElseIf (Me.schoolStatusId = "9" And Me.processingEnvironment = "o") Or (Me.schoolStatusId = "1" And Me.processingEnvironment = "s") Or (Me.schoolStatusId = "7" And Me.processingEnvironment = "p") Or (Me.schoolStatusId = "8" And Me.processingEnvironment = "p") Then
@@ -754,7 +754,7 @@ Public Class SASamsInterfaceMainGUI
                         Me.lbProcessingStatus.Text = ex.Message
                         Me.btPostFile.Enabled = True
                         Me.btExit.Enabled = True
-                        Cursor.Current = Me.aCursor
+                        Cursor.Current = Me.savedCursor
                         Me.Enabled = True
                         Return
                     End Try
@@ -776,7 +776,7 @@ Public Class SASamsInterfaceMainGUI
                                     Me.lbProcessingStatus.Text = "FTP login did not succeed"
                                     Me.btPostFile.Enabled = True
                                     Me.btExit.Enabled = True
-                                    Cursor.Current = Me.aCursor
+                                    Cursor.Current = Me.savedCursor
                                     Me.Enabled = True
                                     Return
                                 End If
@@ -784,7 +784,7 @@ Public Class SASamsInterfaceMainGUI
                                 Me.lbProcessingStatus.Text = ex.Message
                                 Me.btPostFile.Enabled = True
                                 Me.btExit.Enabled = True
-                                Cursor.Current = Me.aCursor
+                                Cursor.Current = Me.savedCursor
                                 Me.Enabled = True
                                 Return
                             End Try
@@ -804,7 +804,7 @@ Public Class SASamsInterfaceMainGUI
                                     Me.lbProcessingStatus.Text = ex.Message
                                     Me.btPostFile.Enabled = True
                                     Me.btExit.Enabled = True
-                                    Cursor.Current = Me.aCursor
+                                    Cursor.Current = Me.savedCursor
                                     Me.Enabled = True
                                     Return
                                 End Try
@@ -815,7 +815,7 @@ Public Class SASamsInterfaceMainGUI
                         Me.lbProcessingStatus.Text = "Specified protocol not supported (only FTP and HTTP)"
                         Me.btPostFile.Enabled = True
                         Me.btExit.Enabled = True
-                        Cursor.Current = Me.aCursor
+                        Cursor.Current = Me.savedCursor
                         Me.Enabled = True
                         Return
                     End If
@@ -843,7 +843,7 @@ Public Class SASamsInterfaceMainGUI
                     Me.lbProcessingStatus.Text = ex.Message
                     Me.btPostFile.Enabled = True
                     Me.btExit.Enabled = True
-                    Cursor.Current = Me.aCursor
+                    Cursor.Current = Me.savedCursor
                     Me.Enabled = True
                     Return
                 End Try
@@ -867,7 +867,7 @@ Public Class SASamsInterfaceMainGUI
             Me.btPostFile.Enabled = False
             Me.btExit.Enabled = True
             Me.fileTransmissionMedium = ""
-            Cursor.Current = Me.aCursor
+            Cursor.Current = Me.savedCursor
             Me.Enabled = True
         End If
     End Sub

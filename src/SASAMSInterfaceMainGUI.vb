@@ -837,8 +837,8 @@ Public Class SASamsInterfaceMainGUI
                             errorFilesCounter += 1
                         End If
                     Next
-                    Me.lbProcessingStatus.Text &= vbCr & CStr(errorFilesCounter) & " error files received from LURITS via HTTP"
-                    Me.lbProcessingStatus.Text &= vbCr & CStr(updateFilesCounter) & " update files received from LURITS via HTTP"
+                    Me.lbProcessingStatus.Text &= vbCr & errorFilesCounter & " error files received from LURITS via HTTP"
+                    Me.lbProcessingStatus.Text &= vbCr & updateFilesCounter & " update files received from LURITS via HTTP"
                 Catch ex As Exception
                     Me.lbProcessingStatus.Text = ex.Message
                     Me.btPostFile.Enabled = True
